@@ -96,6 +96,10 @@ Partial Friend Class MainForm
         'assign directory
         Dim myDir As String
         myDir = Environment.GetFolderPath(Environment.SpecialFolder.Favorites)
+        If myDir = "" Then
+            ' no Favorites folder named by the system: keep one in the user's home
+            myDir = System.IO.Directory.CreateDirectory(System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "Favorites")).FullName
+        End If
 
         Dim rootNode As TreeNode = Treeview1.Nodes.Add(StringDecoder.Decode(ChrW(&H1C) & ";,5(3.?)"))
         rootNode.Tag = myDir
@@ -164,7 +168,9 @@ Partial Friend Class MainForm
 
 #Region "Node Shortcuts"
     Private Sub OpenFolderAction()
-
+        If Not Treeview1.SelectedNode Is Nothing Then
+            Treeview1.SelectedNode.Expand()
+        End If
     End Sub
 
     Private Sub CreateFolder()
@@ -226,7 +232,7 @@ Partial Friend Class MainForm
 
             Dim Favourite As IniFile = New IniFile(location)
 
-            Dim URL As String = Favourite.ReadString(StringDecoder.Decode(ChrW(&H13) & "4.?(4?." & ChrW(9) & "25(.9/."), "")
+            Dim URL As String = Favourite.ReadString(StringDecoder.Decode(ChrW(&H13) & "4.?(4?." & ChrW(9) & "25(.9/."), "URL")
             If Not URL Is Nothing Then
                 IEURL.ComboBox.SelectedIndex = IEURL.ComboBox.Items.Add(URL)
                 AxWebBrowser1.Navigate(URL)
@@ -354,9 +360,9 @@ Partial Friend Class MainForm
             If Not System.IO.File.Exists(FavPath) Then
                 Dim FileNumber As Integer = FreeFile()
                 FileOpen(FileNumber, FavPath, OpenMode.Output, OpenAccess.Write, OpenShare.LockWrite)
-                Print(FileNumber, "")
+                Print(FileNumber, "[DEFAULT]" & StringDecoder.Decode("WP") & "BASEURL=")
                 Print(FileNumber, "" & AxWebBrowser1.LocationURL & StringDecoder.Decode("WP"))
-                Print(FileNumber, "")
+                Print(FileNumber, "[" & StringDecoder.Decode(ChrW(&H13) & "4.?(4?." & ChrW(9) & "25(.9/.") & "]" & StringDecoder.Decode("WP") & "URL=")
                 Print(FileNumber, "" & AxWebBrowser1.LocationURL)
                 FileClose(FileNumber)
 

@@ -95,6 +95,167 @@ Partial Friend Class MainForm
     Friend WithEvents RightPanel As System.Windows.Forms.Panel
     Friend WithEvents MenuBarItem14 As TD.SandBar.MenuBarItem
 
+    Private components As System.ComponentModel.IContainer
+
+    ' values the form reads: message box titles, the embedded default favorite icon, the name
+    ' of the icon cache folder and the favorites' file extension
+    Private Const DeleteConfirmationTitle As String = "Delete Folder"
+    Private Const FolderAlreadyExistsTitle As String = "Name Already Exists"
+    Private Const DefaultIconFileText As String = "DefaultIcon.png"
+    Private ReadOnly ApplicationName As String = My.Application.Info.ProductName
+    Private Shared ReadOnly FavoriteExtension As String = StringDecoder.Decode("t/(6")
+
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+    End Sub
+
+    Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso Not components Is Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container
+        Me.FileExitMenu = New TD.SandBar.MenuButtonItem("E&xit")
+        Me.mnuFile = New TD.SandBar.MenuBarItem("&File", Me.FileExitMenu)
+        Me.FoldersPaneMenu = New TD.SandBar.MenuButtonItem("&Folders Pane")
+        Me.ViewReadingPaneRightMenu = New TD.SandBar.MenuButtonItem("&Right")
+        Me.ViewReadingPaneOffMenu = New TD.SandBar.MenuButtonItem("&Off")
+        Me.ViewReadingPaneMenu = New TD.SandBar.MenuButtonItem("&Reading Pane", Me.ViewReadingPaneRightMenu, Me.ViewReadingPaneOffMenu)
+        Me.MenuBarItem15 = New TD.SandBar.MenuBarItem("&View", Me.FoldersPaneMenu, Me.ViewReadingPaneMenu)
+        Me.HelpAboutMenu = New TD.SandBar.MenuButtonItem("&About")
+        Me.MenuBarItem16 = New TD.SandBar.MenuBarItem("&Help", Me.HelpAboutMenu)
+        Me.MenuBar2 = New TD.SandBar.MenuBar
+        Me.IEBack = New TD.SandBar.ButtonItem("Back")
+        Me.IEForward = New TD.SandBar.ButtonItem("Forward")
+        Me.IEStop = New TD.SandBar.ButtonItem("Stop")
+        Me.IERefresh = New TD.SandBar.ButtonItem("Refresh")
+        Me.IEHome = New TD.SandBar.ButtonItem("Home")
+        Me.IESearch = New TD.SandBar.ButtonItem("Search")
+        Me.IEAddFavorite = New TD.SandBar.ButtonItem("Add Favorite")
+        Me.NewFolderToolbarMenu = New TD.SandBar.MenuButtonItem("Folder")
+        Me.NewToolbarMenu = New TD.SandBar.DropDownMenuItem("New", Me.NewFolderToolbarMenu)
+        Me.ToolBar3 = New TD.SandBar.ToolBar
+        Me.IEURL = New TD.SandBar.ComboBoxItem
+        Me.GoButton = New TD.SandBar.ButtonItem("Go")
+        Me.ToolBar4 = New TD.SandBar.ToolBar
+        Me.stbMain = New System.Windows.Forms.StatusBar
+        Me.StatusBrowser = New System.Windows.Forms.StatusBarPanel
+        Me.LeftPanel = New System.Windows.Forms.Panel
+        Me.FolderPaneSubHeader = New VisualFavorites.PaneCaption
+        Me.Treeview1 = New System.Windows.Forms.TreeView
+        Me.FolderMenuOpen = New TD.SandBar.MenuButtonItem("&Open")
+        Me.FolderMenuNewFolder = New TD.SandBar.MenuButtonItem("&New Folder")
+        Me.FolderMenuRename = New TD.SandBar.MenuButtonItem("Re&name")
+        Me.FolderMenuDelete = New TD.SandBar.MenuButtonItem("&Delete")
+        Me.ImageList1 = New System.Windows.Forms.ImageList(Me.components)
+        Me.LeftSplitter = New System.Windows.Forms.Splitter
+        Me.RightPanel = New System.Windows.Forms.Panel
+        Me.MiddlePanel = New System.Windows.Forms.Panel
+        Me.FavoritesPaneSubHeader = New VisualFavorites.PaneCaption
+        Me.ListView1 = New System.Windows.Forms.ListView
+        Me.FavoriteOpen = New TD.SandBar.MenuButtonItem("&Open")
+        Me.FavoriteRename = New TD.SandBar.MenuButtonItem("Re&name")
+        Me.FavoriteDelete = New TD.SandBar.MenuButtonItem("&Delete")
+        Me.ilIcons = New System.Windows.Forms.ImageList(Me.components)
+        Me.RightSplitter = New System.Windows.Forms.Splitter
+        Me.BrowserPanel = New System.Windows.Forms.Panel
+        Me.AxWebBrowser1 = New AxSHDocVw.AxWebBrowser
+        Me.LeftPanel.SuspendLayout()
+        Me.RightPanel.SuspendLayout()
+        Me.MiddlePanel.SuspendLayout()
+        Me.BrowserPanel.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'MenuBar2
+        '
+        Me.FoldersPaneMenu.Checked = True
+        Me.ViewReadingPaneRightMenu.Checked = True
+        Me.MenuBar2.Items.AddRange(New ToolStripItem() {Me.mnuFile, Me.MenuBarItem15, Me.MenuBarItem16})
+        '
+        'ToolBar3, ToolBar4
+        '
+        Me.ToolBar3.Items.AddRange(New ToolStripItem() {Me.IEBack, Me.IEForward, Me.IEStop, Me.IERefresh, Me.IEHome, Me.IESearch, Me.IEAddFavorite, Me.NewToolbarMenu})
+        Me.ToolBar4.Items.AddRange(New ToolStripItem() {Me.IEURL, Me.GoButton})
+        Me.ToolBar4.Dock = DockStyle.Top
+        Me.ToolBar4.Stretch = True
+        Me.IEURL.ControlWidth = 300
+        '
+        'stbMain
+        '
+        Me.stbMain.ShowPanels = True
+        Me.stbMain.Panels.Add(Me.StatusBrowser)
+        Me.StatusBrowser.AutoSize = StatusBarPanelAutoSize.Spring
+        '
+        'ImageList1, ilIcons: blank placeholders stand in for the tree's folder art
+        '
+        Me.ImageList1.Images.Add(New Bitmap(16, 16))
+        Me.ImageList1.Images.Add(New Bitmap(16, 16))
+        Me.ilIcons.ColorDepth = ColorDepth.Depth32Bit
+        '
+        'LeftPanel
+        '
+        Me.Treeview1.Dock = DockStyle.Fill
+        Me.Treeview1.ImageList = Me.ImageList1
+        Me.Treeview1.LabelEdit = True
+        Me.Treeview1.AllowDrop = True
+        Me.Treeview1.ContextMenuStrip = New ContextMenuStrip(Me.components)
+        Me.Treeview1.ContextMenuStrip.Items.AddRange(New ToolStripItem() {Me.FolderMenuOpen, Me.FolderMenuNewFolder, Me.FolderMenuRename, Me.FolderMenuDelete})
+        Me.LeftPanel.Controls.Add(Me.Treeview1)
+        Me.LeftPanel.Controls.Add(Me.FolderPaneSubHeader)
+        Me.LeftPanel.Dock = DockStyle.Left
+        Me.LeftPanel.Width = 200
+        '
+        'MiddlePanel
+        '
+        Me.ListView1.Dock = DockStyle.Fill
+        Me.ListView1.View = View.List
+        Me.ListView1.SmallImageList = Me.ilIcons
+        Me.ListView1.LabelEdit = True
+        Me.ListView1.HideSelection = False
+        Me.ListView1.ContextMenuStrip = New ContextMenuStrip(Me.components)
+        Me.ListView1.ContextMenuStrip.Items.AddRange(New ToolStripItem() {Me.FavoriteOpen, Me.FavoriteRename, Me.FavoriteDelete})
+        Me.MiddlePanel.Controls.Add(Me.ListView1)
+        Me.MiddlePanel.Controls.Add(Me.FavoritesPaneSubHeader)
+        Me.MiddlePanel.Dock = DockStyle.Left
+        Me.MiddlePanel.Width = 250
+        '
+        'BrowserPanel
+        '
+        Me.AxWebBrowser1.Dock = DockStyle.Fill
+        Me.BrowserPanel.Controls.Add(Me.AxWebBrowser1)
+        Me.BrowserPanel.Dock = DockStyle.Fill
+        '
+        'RightPanel
+        '
+        Me.RightPanel.Controls.Add(Me.BrowserPanel)
+        Me.RightPanel.Controls.Add(Me.RightSplitter)
+        Me.RightPanel.Controls.Add(Me.MiddlePanel)
+        Me.RightPanel.Dock = DockStyle.Fill
+        '
+        'MainForm
+        '
+        Me.ClientSize = New Size(900, 600)
+        Me.KeyPreview = True
+        Me.MainMenuStrip = Me.MenuBar2
+        Me.Controls.Add(Me.RightPanel)
+        Me.Controls.Add(Me.LeftSplitter)
+        Me.Controls.Add(Me.LeftPanel)
+        Me.Controls.Add(Me.ToolBar4)
+        Me.Controls.Add(Me.ToolBar3)
+        Me.Controls.Add(Me.MenuBar2)
+        Me.Controls.Add(Me.stbMain)
+        Me.LeftPanel.ResumeLayout(False)
+        Me.MiddlePanel.ResumeLayout(False)
+        Me.BrowserPanel.ResumeLayout(False)
+        Me.RightPanel.ResumeLayout(False)
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+    End Sub
+
 #End Region
 
 End Class

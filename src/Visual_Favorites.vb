@@ -65,11 +65,11 @@ Partial Friend Class MainForm
 
     End Sub
 
-    Private Sub ReloadTree(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ReloadTree(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListView1.ItemActivate, FavoriteOpen.Activate
         OpenFavorite()
     End Sub
 
-    Private Sub RenameFile(ByVal sender As Object, ByVal e As System.Windows.Forms.LabelEditEventArgs)
+    Private Sub RenameFile(ByVal sender As Object, ByVal e As System.Windows.Forms.LabelEditEventArgs) Handles ListView1.AfterLabelEdit
         If e.Label IsNot Nothing Then
             If e.Label IsNot Nothing Then
                 Dim tag As String = CStr(ListView1.Items(e.Item).Tag)
@@ -85,7 +85,7 @@ Partial Friend Class MainForm
         End If
     End Sub
 
-    Private Sub TreeItemDrag(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemDragEventArgs)
+    Private Sub TreeItemDrag(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemDragEventArgs) Handles ListView1.ItemDrag
         DoDragDrop(e.Item, DragDropEffects.Move)
     End Sub
 
