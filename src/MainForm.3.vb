@@ -284,7 +284,8 @@ Partial Friend Class MainForm
 #End Region
 
     Private Sub ToggleFullscreen()
-        If (Me.WindowState <> FormWindowState.Maximized) Then
+        ' the border tells full screen: Mono does not report a maximized window state
+        If (FormBorderStyle <> FormBorderStyle.None) Then
             FormBorderStyle = FormBorderStyle.None
             Me.WindowState = FormWindowState.Maximized
         Else

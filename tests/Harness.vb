@@ -41,10 +41,55 @@ Public MustInherit Class Harness
         Return node
     End Function
 
+    ''' <summary>Writes an Internet Shortcut file into the folder.</summary>
+    Friend Shared Function WriteFavorite(ByVal folder As String, ByVal name As String, ByVal url As String, Optional ByVal iconFile As String = Nothing) As String
+        Dim file As String = Path.Combine(folder, name & ".url")
+        System.IO.File.WriteAllText(file, "[InternetShortcut]" & vbCrLf & "URL=" & url & vbCrLf & If(iconFile Is Nothing, "", "IconFile=" & iconFile & vbCrLf))
+        Return file
+    End Function
+
+    ''' <summary>Writes a page with this title to a temporary file and returns its file URL.</summary>
+    Friend Function WritePage(ByVal name As String, ByVal title As String) As String
+        Dim file As String = Path.Combine(Home, name & ".html")
+        System.IO.File.WriteAllText(file, "<html><head><title>" & title & "</title></head><body>" & name & "</body></html>")
+        Return New Uri(file).AbsoluteUri
+    End Function
+
     Friend Shared Sub Press(ByVal control As Control, ByVal key As Keys)
-        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(control, New Object() {New KeyEventArgs(key)})
+        Raise(control, "OnKeyDown", New KeyEventArgs(key))
+    End Sub
+
+    Friend Shared Sub Raise(ByVal control As Control, ByVal method As String, ByVal args As EventArgs)
+        control.GetType().GetMethod(method, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public, Nothing, New Type() {args.GetType()}, Nothing).Invoke(control, New Object() {args})
         Application.DoEvents()
     End Sub
+
+    ''' <summary>Drags the data over the folder's node and drops it there.</summary>
+    Friend Sub Drop(ByVal node As TreeNode, ByVal data As DataObject)
+        Dim at As Point = Form.Treeview1.PointToScreen(New Point(node.Bounds.X + 2, node.Bounds.Y + node.Bounds.Height \ 2))
+        Dim args As New DragEventArgs(data, 0, at.X, at.Y, DragDropEffects.All, DragDropEffects.None)
+        Raise(Form.Treeview1, "OnDragEnter", args)
+        Raise(Form.Treeview1, "OnDragOver", args)
+        Raise(Form.Treeview1, "OnDragDrop", args)
+    End Sub
+
+    ''' <summary>Types a name into the label edit box open on the control and presses Enter.</summary>
+    Friend Shared Sub TypeLabel(ByVal control As Control, ByVal text As String)
+        Dim box As TextBox = FindEditBox(control)
+        box.Text = text
+        Press(box, Keys.Enter)
+    End Sub
+
+    Private Shared Function FindEditBox(ByVal control As Control) As TextBox
+        ' Mono keeps the list's edit box among the controls that Controls leaves out
+        Dim all As Control() = DirectCast(control.Controls.GetType().GetMethod("GetAllControls", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(control.Controls, Nothing), Control())
+        For Each child As Control In all
+            If TypeOf child Is TextBox AndAlso child.Visible Then Return DirectCast(child, TextBox)
+            Dim box As TextBox = FindEditBox(child)
+            If box IsNot Nothing Then Return box
+        Next
+        Return Nothing
+    End Function
 
     ''' <summary>Runs action and closes the first modal dialog it opens with the answer; returns the dialog's text.</summary>
     Friend Shared Function Answer(ByVal result As DialogResult, ByVal action As Action) As String
