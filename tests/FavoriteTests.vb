@@ -48,6 +48,17 @@ Public Class FavoriteTests
     End Sub
 
     <Fact()>
+    Public Sub IniFileReadsTheKeyOfItsOwnSection()
+        Dim file As String = Path.Combine(Home, "shortcut.url")
+        System.IO.File.WriteAllText(file, "[DEFAULT]" & vbCrLf & "URL=http://127.0.0.1/base" & vbCrLf & " [internetshortcut] " & vbCrLf & "url = http://127.0.0.1/page" & vbCrLf & "Title" & vbCrLf)
+        Dim ini As New IniFile(file)
+        Assert.Equal("http://127.0.0.1/page", ini.ReadString("InternetShortcut", "URL"))
+        Assert.Null(ini.ReadString("InternetShortcut", "IconFile"))
+        Assert.Null(ini.ReadString("InternetShortcut", "Title"))
+        Assert.Null(ini.ReadString("Other", "URL"))
+    End Sub
+
+    <Fact()>
     Public Sub OpenFavoriteShowsItsPage()
         Dim page As String = WritePage("first", "First page")
         WriteFavorite(Path.Combine(Favorites, "Tech"), "First", page)
