@@ -43,38 +43,40 @@ Friend NotInheritable Class KeyBinding
     End Sub
 End Class
 
-''' <summary>Runs a command when a menu item is activated and keeps the item enabled with it.</summary>
-Friend NotInheritable Class MenuButtonItemBinding
-    Private Sub New()
+''' <summary>Keeps a menu or toolbar item enabled with the command that it runs.</summary>
+Friend MustInherit Class ItemBinding
+    Protected Shared Sub Follow(ByVal item As ToolStripItem, ByVal command As ToggleCommand)
+        item.Enabled = command.IsEnabled()
+        AddHandler command.EnabledChanged, Sub(enabled As Boolean) item.Enabled = enabled
     End Sub
+End Class
+
+''' <summary>Runs a command when a menu item is activated.</summary>
+Friend NotInheritable Class MenuButtonItemBinding
+    Inherits ItemBinding
 
     Public Shared Sub Bind(ByVal item As TD.SandBar.MenuButtonItem, ByVal command As ToggleCommand)
         AddHandler item.Activate, AddressOf command.Execute
-        item.Enabled = command.IsEnabled()
-        AddHandler command.EnabledChanged, Sub(enabled As Boolean) item.Enabled = enabled
+        Follow(item, command)
     End Sub
 End Class
 
-''' <summary>Runs a command when a toolbar button is activated and keeps the button enabled with it.</summary>
+''' <summary>Runs a command when a toolbar button is activated.</summary>
 Friend NotInheritable Class ButtonItemBinding
-    Private Sub New()
-    End Sub
+    Inherits ItemBinding
 
     Public Shared Sub Bind(ByVal item As TD.SandBar.ButtonItem, ByVal command As ToggleCommand)
         AddHandler item.Activate, AddressOf command.Execute
-        item.Enabled = command.IsEnabled()
-        AddHandler command.EnabledChanged, Sub(enabled As Boolean) item.Enabled = enabled
+        Follow(item, command)
     End Sub
 End Class
 
-''' <summary>Runs a command when a drop-down button is activated and keeps the button enabled with it.</summary>
+''' <summary>Runs a command when a drop-down button is activated.</summary>
 Friend NotInheritable Class DropDownMenuItemBinding
-    Private Sub New()
-    End Sub
+    Inherits ItemBinding
 
     Public Shared Sub Bind(ByVal item As TD.SandBar.DropDownMenuItem, ByVal command As ToggleCommand)
         AddHandler item.Activate, AddressOf command.Execute
-        item.Enabled = command.IsEnabled()
-        AddHandler command.EnabledChanged, Sub(enabled As Boolean) item.Enabled = enabled
+        Follow(item, command)
     End Sub
 End Class
