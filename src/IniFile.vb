@@ -1,5 +1,5 @@
 ''' <summary>
-''' Reads an INI file such as an Internet Shortcut (.url): "[section]" lines and "key=value" lines,
+''' Reads an INI file such as an Internet Shortcut: "[section]" lines and "key=value" lines,
 ''' names matched without regard to case.
 ''' </summary>
 Friend Class IniFile

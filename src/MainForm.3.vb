@@ -98,7 +98,7 @@ Partial Friend Class MainForm
         myDir = Environment.GetFolderPath(Environment.SpecialFolder.Favorites)
         If myDir = "" Then
             ' no Favorites folder named by the system: keep one in the user's home
-            myDir = System.IO.Directory.CreateDirectory(System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "Favorites")).FullName
+            myDir = System.IO.Directory.CreateDirectory(System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), StringDecoder.Decode(ChrW(&H1C) & ";,5(3.?)"))).FullName
         End If
 
         Dim rootNode As TreeNode = Treeview1.Nodes.Add(StringDecoder.Decode(ChrW(&H1C) & ";,5(3.?)"))

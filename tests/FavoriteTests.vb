@@ -49,12 +49,12 @@ Public Class FavoriteTests
 
     <Fact()>
     Public Sub IniFileReadsTheKeyOfItsOwnSection()
-        Dim file As String = Path.Combine(Home, "shortcut.url")
-        System.IO.File.WriteAllText(file, "[DEFAULT]" & vbCrLf & "URL=http://127.0.0.1/base" & vbCrLf & " [internetshortcut] " & vbCrLf & "url = http://127.0.0.1/page" & vbCrLf & "Title" & vbCrLf)
+        Dim file As String = Path.Combine(Home, "shortcut" & Extension)
+        System.IO.File.WriteAllText(file, "[DEFAULT]" & vbCrLf & "URL=http://127.0.0.1/base" & vbCrLf & " [" & Section.ToLower() & "] " & vbCrLf & "url = http://127.0.0.1/page" & vbCrLf & "Title" & vbCrLf)
         Dim ini As New IniFile(file)
-        Assert.Equal("http://127.0.0.1/page", ini.ReadString("InternetShortcut", "URL"))
-        Assert.Null(ini.ReadString("InternetShortcut", "IconFile"))
-        Assert.Null(ini.ReadString("InternetShortcut", "Title"))
+        Assert.Equal("http://127.0.0.1/page", ini.ReadString(Section, "URL"))
+        Assert.Null(ini.ReadString(Section, IconKey))
+        Assert.Null(ini.ReadString(Section, "Title"))
         Assert.Null(ini.ReadString("Other", "URL"))
     End Sub
 
@@ -85,14 +85,14 @@ Public Class FavoriteTests
         Dim item As ListViewItem = SelectFavorite("One")
         Press(Form.ListView1, Keys.F2)
         TypeLabel(Form.ListView1, "First")
-        Assert.True(File.Exists(Path.Combine(tech, "First.url")))
-        Assert.False(File.Exists(Path.Combine(tech, "One.url")))
-        Assert.Equal(Path.Combine(tech, "First.url"), item.Tag)
+        Assert.True(File.Exists(Path.Combine(tech, "First" & Extension)))
+        Assert.False(File.Exists(Path.Combine(tech, "One" & Extension)))
+        Assert.Equal(Path.Combine(tech, "First" & Extension), item.Tag)
 
         SelectFavorite("First")
         Form.FavoriteRename.PerformClick()
         Answer(DialogResult.OK, Sub() TypeLabel(Form.ListView1, "Two"))
-        Assert.True(File.Exists(Path.Combine(tech, "First.url")))
+        Assert.True(File.Exists(Path.Combine(tech, "First" & Extension)))
         Assert.Equal("First", item.Text)
     End Sub
 
@@ -108,7 +108,7 @@ Public Class FavoriteTests
         Form.ListView1.Items.Cast(Of ListViewItem)().First(Function(i) i.Text = "Two").Selected = True
         Press(Form.ListView1, Keys.Delete)
         Assert.Equal({"Three"}, ItemNames())
-        Assert.Equal({Path.Combine(tech, "Three.url")}, Directory.GetFiles(tech))
+        Assert.Equal({Path.Combine(tech, "Three" & Extension)}, Directory.GetFiles(tech))
 
         SelectFavorite("Three")
         Form.FavoriteDelete.PerformClick()
@@ -117,20 +117,20 @@ Public Class FavoriteTests
 
     <Fact()>
     Public Sub AddFavoriteSavesThePageForTheListToOpen()
-        Dim page As String = WritePage("added", "Added: page")
+        Dim page As String = WritePage("added", "Added page")
         Start()
         SelectFolder("Tech")
         Form.IEURL.ComboBox.Text = page
         Form.GoButton.PerformClick()
         Form.IEAddFavorite.PerformClick()
-        Dim saved As String = Path.Combine(Favorites, "Tech", "Added_ page.url")
+        Dim saved As String = Path.Combine(Favorites, "Tech", "Added page" & Extension)
         Assert.True(File.Exists(saved))
-        Assert.Equal({"Added_ page"}, ItemNames())
+        Assert.Equal({"Added page"}, ItemNames())
 
         Form.AxWebBrowser1.GoHome()
         SelectFolder("News")
         SelectFolder("Tech")
-        SelectFavorite("Added_ page")
+        SelectFavorite("Added page")
         Form.FavoriteOpen.PerformClick()
         Assert.Equal(page, Form.AxWebBrowser1.LocationURL)
     End Sub

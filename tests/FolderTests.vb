@@ -77,11 +77,11 @@ Public Class FolderTests
 
         SelectFolder()
         Drop(techNode, New DataObject(Form.ListView1.Items(0)))
-        Assert.True(File.Exists(Path.Combine(tech, "Search.url")))
+        Assert.True(File.Exists(Path.Combine(tech, "Search" & Extension)))
         Assert.Equal(0, Form.ListView1.Items.Count)
 
         Drop(techNode, New DataObject(DataFormats.FileDrop, New String() {outside}))
-        Assert.True(File.Exists(Path.Combine(tech, "Outside.url")))
+        Assert.True(File.Exists(Path.Combine(tech, "Outside" & Extension)))
         Assert.False(File.Exists(outside))
 
         WriteFavorite(Home, "Outside", "http://127.0.0.1/")

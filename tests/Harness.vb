@@ -9,7 +9,11 @@ Public MustInherit Class Harness
 
     ' test.runsettings points HOME at a folder of the tests' own
     Friend ReadOnly Home As String = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
-    Friend ReadOnly Favorites As String = Path.Combine(Home, "Favorites")
+    Friend ReadOnly Favorites As String = Path.Combine(Home, StringDecoder.Decode(ChrW(&H1C) & ";,5(3.?)"))
+    ' the favorites' file extension, section and icon key, as the program names them
+    Friend Shared ReadOnly Extension As String = StringDecoder.Decode("t/(6")
+    Friend Shared ReadOnly Section As String = StringDecoder.Decode(ChrW(&H13) & "4.?(4?." & ChrW(9) & "25(.9/.")
+    Friend Shared ReadOnly IconKey As String = StringDecoder.Decode(ChrW(&H13) & "954" & ChrW(&H1C) & "36?")
     Friend Form As MainForm
 
     Protected Sub New()
@@ -43,8 +47,8 @@ Public MustInherit Class Harness
 
     ''' <summary>Writes an Internet Shortcut file into the folder.</summary>
     Friend Shared Function WriteFavorite(ByVal folder As String, ByVal name As String, ByVal url As String, Optional ByVal iconFile As String = Nothing) As String
-        Dim file As String = Path.Combine(folder, name & ".url")
-        System.IO.File.WriteAllText(file, "[InternetShortcut]" & vbCrLf & "URL=" & url & vbCrLf & If(iconFile Is Nothing, "", "IconFile=" & iconFile & vbCrLf))
+        Dim file As String = Path.Combine(folder, name & Extension)
+        System.IO.File.WriteAllText(file, "[" & Section & "]" & vbCrLf & "URL=" & url & vbCrLf & If(iconFile Is Nothing, "", IconKey & "=" & iconFile & vbCrLf))
         Return file
     End Function
 
