@@ -103,7 +103,7 @@ Partial Friend Class MainForm
     Private Const FolderAlreadyExistsTitle As String = "Name Already Exists"
     Private Const DefaultIconFileText As String = "DefaultIcon.png"
     Private ReadOnly ApplicationName As String = My.Application.Info.ProductName
-    Private Shared ReadOnly FavoriteExtension As String = StringDecoder.Decode("t/(6")
+    Friend Shared ReadOnly FavoriteExtension As String = StringDecoder.Decode("t/(6")
 
     Public Sub New()
         MyBase.New()

@@ -11,7 +11,7 @@ Public MustInherit Class Harness
     Friend ReadOnly Home As String = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
     Friend ReadOnly Favorites As String = Path.Combine(Home, StringDecoder.Decode(ChrW(&H1C) & ";,5(3.?)"))
     ' the favorites' file extension, section and icon key, as the program names them
-    Friend Shared ReadOnly Extension As String = StringDecoder.Decode("t/(6")
+    Friend Shared ReadOnly Extension As String = MainForm.FavoriteExtension
     Friend Shared ReadOnly Section As String = StringDecoder.Decode(ChrW(&H13) & "4.?(4?." & ChrW(9) & "25(.9/.")
     Friend Shared ReadOnly IconKey As String = StringDecoder.Decode(ChrW(&H13) & "954" & ChrW(&H1C) & "36?")
     Friend Form As MainForm
