@@ -164,6 +164,15 @@ Partial Friend Class MainForm
         Next subdir
         Return count
     End Function
+
+    Private Sub UpdateSubfolderTags(ByVal pnode As TreeNode)
+        ' point the subfolder nodes at their paths under the moved or renamed folder
+        Dim node As TreeNode
+        For Each node In pnode.Nodes
+            node.Tag = CStr(pnode.Tag) & System.IO.Path.DirectorySeparatorChar & System.IO.Path.GetFileName(CStr(node.Tag))
+            UpdateSubfolderTags(node)
+        Next node
+    End Sub
 #End Region
 
 #Region "Node Shortcuts"
@@ -395,6 +404,7 @@ Partial Friend Class MainForm
 
         aboutBox.Visible = False
         aboutBox.ShowDialog(Me)
+        aboutBox.Dispose()
     End Sub
 
 #End Region
@@ -431,6 +441,7 @@ Partial Friend Class MainForm
 
                 System.IO.Directory.Move(CStr(e.Node.Tag), CurrId)
                 e.Node.Tag = CurrId
+                UpdateSubfolderTags(e.Node)
 
             Else
 
@@ -525,6 +536,7 @@ Partial Friend Class MainForm
                             ListView1.SmallImageList.Images.Add(myIcon)
                             myIcon.Dispose()
                         Catch ex As System.Exception
+                            URL = Nothing
                             System.Diagnostics.Debugger.Break()
                         End Try
                     Else
@@ -561,6 +573,7 @@ Partial Friend Class MainForm
                             URL = Nothing
 
                         Catch exx As Exception
+                            URL = Nothing
                             System.Diagnostics.Debugger.Break()
                         End Try
 
@@ -590,12 +603,23 @@ Partial Friend Class MainForm
 
         Dim prq As System.Net.HttpWebRequest = CType(System.Net.WebRequest.Create(url), System.Net.HttpWebRequest)
         Dim prs As System.Net.HttpWebResponse = CType(prq.GetResponse(), System.Net.HttpWebResponse)
-        Dim prp As System.IO.Stream = prs.GetResponseStream
-        Dim brp As New System.IO.BinaryReader(prp)
-        Dim myLong As Long = prs.ContentLength
-        Dim byteStream() As Byte = brp.ReadBytes(CInt(myLong))
-        prs.Close()
-        DownloadBytes = byteStream
+        Try
+            Dim prp As System.IO.Stream = prs.GetResponseStream
+            Dim brp As New System.IO.BinaryReader(prp)
+            Dim myLong As Long = prs.ContentLength
+            Dim byteStream() As Byte
+            If myLong >= 0 Then
+                byteStream = brp.ReadBytes(CInt(myLong))
+            Else
+                ' no Content-Length (a chunked reply): read to the end
+                Dim rest As New System.IO.MemoryStream()
+                prp.CopyTo(rest)
+                byteStream = rest.ToArray()
+            End If
+            DownloadBytes = byteStream
+        Finally
+            prs.Close()
+        End Try
     End Function
 #End Region
 
@@ -627,6 +651,7 @@ Partial Friend Class MainForm
                     System.IO.Directory.Move(CStr(sourceNode.Tag), CStr(cn.Tag) & System.IO.Path.DirectorySeparatorChar & System.IO.Path.GetFileName(CStr(sourceNode.Tag)))
                     sourceNode.Remove()
                     sourceNode.Tag = CStr(cn.Tag) & System.IO.Path.DirectorySeparatorChar & System.IO.Path.GetFileName(CStr(sourceNode.Tag))
+                    UpdateSubfolderTags(sourceNode)
                     Dim newTargetIndex As Integer = cn.Nodes.Add(sourceNode)
 
                     If (Not cn.IsExpanded) Then cn.Expand()

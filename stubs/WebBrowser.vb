@@ -8,25 +8,10 @@ Imports System.Text.RegularExpressions
 Namespace SHDocVw
 
     Public Enum OLECMDID
-        OLECMDID_OPEN = 1
-        OLECMDID_SAVE = 3
-        OLECMDID_SAVEAS = 4
-        OLECMDID_SAVECOPYAS = 5
         OLECMDID_PRINT = 6
-        OLECMDID_PRINTPREVIEW = 7
-        OLECMDID_PAGESETUP = 8
-        OLECMDID_PROPERTIES = 10
-        OLECMDID_CUT = 11
-        OLECMDID_COPY = 12
-        OLECMDID_PASTE = 13
-        OLECMDID_PASTESPECIAL = 14
-        OLECMDID_UNDO = 15
-        OLECMDID_REDO = 16
-        OLECMDID_SELECTALL = 17
         OLECMDID_REFRESH = 22
         OLECMDID_STOP = 23
         OLECMDID_UPDATECOMMANDS = 30
-        OLECMDID_SHOWPAGESETUP = 49
     End Enum
 
     Public Enum OLECMDEXECOPT

@@ -36,6 +36,7 @@ Public Class FolderTests
 
     <Fact()>
     Public Sub RenameFolderMovesItAndRefusesATakenName()
+        Directory.CreateDirectory(Path.Combine(Favorites, "Tech", "Old"))
         Start()
         Dim tech As TreeNode = SelectFolder("Tech")
         Press(Form.Treeview1, Keys.F2)
@@ -43,6 +44,7 @@ Public Class FolderTests
         Assert.True(Directory.Exists(Path.Combine(Favorites, "Science")))
         Assert.False(Directory.Exists(Path.Combine(Favorites, "Tech")))
         Assert.Equal(Path.Combine(Favorites, "Science"), tech.Tag)
+        Assert.Equal(Path.Combine(Favorites, "Science", "Old"), tech.Nodes(0).Tag)
 
         Form.FolderMenuRename.PerformClick()
         Dim title As String = Answer(DialogResult.OK, Sub() TypeLabel(Form.Treeview1, "News"))
@@ -67,6 +69,7 @@ Public Class FolderTests
         Dim tech As String = Path.Combine(Favorites, "Tech")
         WriteFavorite(Favorites, "Search", "http://127.0.0.1/")
         Dim outside As String = WriteFavorite(Home, "Outside", "http://127.0.0.1/")
+        Directory.CreateDirectory(Path.Combine(Favorites, "News", "Local", "Old"))
         Start()
         Dim techNode As TreeNode = SelectFolder("Tech")
         Dim local As TreeNode = SelectFolder("News", "Local")
@@ -74,6 +77,7 @@ Public Class FolderTests
         Assert.True(Directory.Exists(Path.Combine(tech, "Local")))
         Assert.Equal({"Local"}, FolderNames(techNode))
         Assert.Same(local, Form.Treeview1.SelectedNode)
+        Assert.Equal(Path.Combine(tech, "Local", "Old"), local.Nodes(0).Tag)
 
         SelectFolder()
         Drop(techNode, New DataObject(Form.ListView1.Items(0)))
