@@ -4,15 +4,13 @@
 Friend Class AboutForm
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents OKButton As System.Windows.Forms.Button
-
     Public Sub New()
         MyBase.New()
         Dim info As Label = New Label()
         info.Dock = DockStyle.Fill
         info.TextAlign = ContentAlignment.MiddleCenter
         info.Text = My.Application.Info.ProductName & " " & My.Application.Info.Version.ToString()
-        OKButton = New Button()
+        Dim OKButton As Button = New Button()
         OKButton.Text = "OK"
         OKButton.Dock = DockStyle.Bottom
         OKButton.DialogResult = DialogResult.OK
