@@ -19,14 +19,14 @@ Partial Friend Class MainForm
     Dim _renameFavoriteShortcut As ToggleCommand
     Dim _deleteFavoriteShortcut As ToggleCommand
     Dim _goShortcut As ToggleCommand
-    Dim _busyState As ToggleCommand
-    Dim _backState As ToggleCommand
+    Dim _stopShortcut As ToggleCommand
+    Dim _refreshShortcut As ToggleCommand
     Dim _homeShortcut As ToggleCommand
     Dim _addFavoriteShortcut As ToggleCommand
-    Dim _backEnabledState As ToggleCommand
+    Dim _forwardShortcut As ToggleCommand
     Dim _backShortcut As ToggleCommand
     Dim _fullscreenShortcut As ToggleCommand
-    Dim _refreshState As ToggleCommand
+    Dim _searchShortcut As ToggleCommand
     Dim _foldersPaneShortcut As ToggleCommand
     Dim _exitShortcut As ToggleCommand
     Dim _helpAboutShortcut As ToggleCommand
@@ -64,19 +64,19 @@ Partial Friend Class MainForm
         ButtonItemBinding.Bind(GoButton, _goShortcut)
         _addFavoriteShortcut = New ToggleCommand(New ToggleCommand.CommandAction(AddressOf AddFavorite))
         ButtonItemBinding.Bind(IEAddFavorite, _addFavoriteShortcut)
-        _busyState = New ToggleCommand(New ToggleCommand.CommandAction(AddressOf StopNavigation))
-        ButtonItemBinding.Bind(IEStop, _busyState)
-        _backState = New ToggleCommand(New ToggleCommand.CommandAction(AddressOf AppHost))
-        KeyBinding.Bind(Keys.F5, Me, _backState)
-        ButtonItemBinding.Bind(IERefresh, _backState)
+        _stopShortcut = New ToggleCommand(New ToggleCommand.CommandAction(AddressOf StopNavigation))
+        ButtonItemBinding.Bind(IEStop, _stopShortcut)
+        _refreshShortcut = New ToggleCommand(New ToggleCommand.CommandAction(AddressOf RefreshPage))
+        KeyBinding.Bind(Keys.F5, Me, _refreshShortcut)
+        ButtonItemBinding.Bind(IERefresh, _refreshShortcut)
         _homeShortcut = New ToggleCommand(New ToggleCommand.CommandAction(AddressOf GoHomePage))
         ButtonItemBinding.Bind(IEHome, _homeShortcut)
-        _backEnabledState = New ToggleCommand(New ToggleCommand.CommandAction(AddressOf GoForward))
-        ButtonItemBinding.Bind(IEForward, _backEnabledState)
+        _forwardShortcut = New ToggleCommand(New ToggleCommand.CommandAction(AddressOf GoForward))
+        ButtonItemBinding.Bind(IEForward, _forwardShortcut)
         _backShortcut = New ToggleCommand(New ToggleCommand.CommandAction(AddressOf GoBack))
         ButtonItemBinding.Bind(IEBack, _backShortcut)
-        _refreshState = New ToggleCommand(New ToggleCommand.CommandAction(AddressOf FocusBrowser))
-        ButtonItemBinding.Bind(IESearch, _refreshState)
+        _searchShortcut = New ToggleCommand(New ToggleCommand.CommandAction(AddressOf FocusBrowser))
+        ButtonItemBinding.Bind(IESearch, _searchShortcut)
         _foldersPaneShortcut = New ToggleCommand(New ToggleCommand.CommandAction(AddressOf ToggleFoldersPane))
         MenuButtonItemBinding.Bind(FoldersPaneMenu, _foldersPaneShortcut)
         _exitShortcut = New ToggleCommand(New ToggleCommand.CommandAction(AddressOf ExitApplication))
@@ -128,9 +128,9 @@ Partial Friend Class MainForm
 
         'set initial state of toolbar commands
         _backShortcut.SetEnabled(False)
-        _backEnabledState.SetEnabled(False)
-        _busyState.SetEnabled(False)
-        _backState.SetEnabled(False)
+        _forwardShortcut.SetEnabled(False)
+        _stopShortcut.SetEnabled(False)
+        _refreshShortcut.SetEnabled(False)
         _homeShortcut.SetEnabled(True)
 
         AxWebBrowser1.EndInit()
@@ -309,7 +309,7 @@ Partial Friend Class MainForm
             AxWebBrowser1.GoForward()
         Catch ex As Exception
             ' this exception trapping should not be neccessary
-            _backEnabledState.SetEnabled(False)
+            _forwardShortcut.SetEnabled(False)
         End Try
     End Sub
 
@@ -326,13 +326,13 @@ Partial Friend Class MainForm
         AxWebBrowser1.Stop()
     End Sub
 
-    Private Sub AppHost()
+    Private Sub RefreshPage()
         Try
             AxWebBrowser1.CtlRefresh()
         Catch ex As Exception
             ' this exception trapping is neccessary when refreshing a document which
             ' has been newly added to the favourites
-            _backState.SetEnabled(False)
+            _refreshShortcut.SetEnabled(False)
         End Try
     End Sub
 
@@ -435,12 +435,12 @@ Partial Friend Class MainForm
 
         If Not e.Label Is Nothing Then
 
-            Dim CurrId As String = CStr(e.Node.Tag)
-            CurrId = CurrId.Substring(0, CurrId.Length - System.IO.Path.GetFileName(CurrId).Length) + e.Label
-            If (Not System.IO.Directory.Exists(CurrId)) Then
+            Dim NewPath As String = CStr(e.Node.Tag)
+            NewPath = NewPath.Substring(0, NewPath.Length - System.IO.Path.GetFileName(NewPath).Length) + e.Label
+            If (Not System.IO.Directory.Exists(NewPath)) Then
 
-                System.IO.Directory.Move(CStr(e.Node.Tag), CurrId)
-                e.Node.Tag = CurrId
+                System.IO.Directory.Move(CStr(e.Node.Tag), NewPath)
+                e.Node.Tag = NewPath
                 UpdateSubfolderTags(e.Node)
 
             Else
@@ -465,8 +465,8 @@ Partial Friend Class MainForm
             _newFolderShortcut.SetEnabled(True)
         End If
 
-        Dim CurrId As String
-        CurrId = CStr(Treeview1.SelectedNode.Tag)
+        Dim FolderPath As String
+        FolderPath = CStr(Treeview1.SelectedNode.Tag)
 
         ' Erase the current contents of the ListView
         ListView1.Items.Clear()
@@ -477,15 +477,15 @@ Partial Friend Class MainForm
 
         Dim Count As Integer = 0
 
-        Dim DefaultIconPath As String = System.Environment.GetFolderPath(Environment.SpecialFolder.Personal) & System.IO.Path.DirectorySeparatorChar & ApplicationName & System.IO.Path.DirectorySeparatorChar & StringDecoder.Decode(ChrW(&H13) & "954)")
-        If Not System.IO.Directory.Exists(DefaultIconPath) Then
-            System.IO.Directory.CreateDirectory(DefaultIconPath)
+        Dim IconCachePath As String = System.Environment.GetFolderPath(Environment.SpecialFolder.Personal) & System.IO.Path.DirectorySeparatorChar & ApplicationName & System.IO.Path.DirectorySeparatorChar & StringDecoder.Decode(ChrW(&H13) & "954)")
+        If Not System.IO.Directory.Exists(IconCachePath) Then
+            System.IO.Directory.CreateDirectory(IconCachePath)
         End If
 
         ' Add the favorites that are located in the
         ' selected node of the TreeView control.
-        If Not CurrId Is Nothing AndAlso System.IO.Directory.Exists(CurrId) Then
-            For Each Address As String In System.IO.Directory.GetFiles(CurrId, "*" & FavoriteExtension)
+        If Not FolderPath Is Nothing AndAlso System.IO.Directory.Exists(FolderPath) Then
+            For Each Address As String In System.IO.Directory.GetFiles(FolderPath, "*" & FavoriteExtension)
 
                 Dim FileNameText As String = System.IO.Path.GetFileName(Address)
                 FileNameText = FileNameText.Substring(0, (FileNameText.Length - 4))
@@ -525,7 +525,7 @@ Partial Friend Class MainForm
                         IconPathText = IconPathText.Replace(StringDecoder.Decode("u"), StringDecoder.Decode(ChrW(5)))
                     End If
 
-                    IconPath = DefaultIconPath & System.IO.Path.DirectorySeparatorChar & IconPathText
+                    IconPath = IconCachePath & System.IO.Path.DirectorySeparatorChar & IconPathText
 
                     ' if the file icon was cached
                     If System.IO.File.Exists(IconPath) Then
@@ -583,12 +583,12 @@ Partial Friend Class MainForm
 
 
                 Dim FavInfo As System.IO.FileInfo = New System.IO.FileInfo(Address)
-                Dim Node As ListViewItem = ListView1.Items.Add(FileNameText)
-                Node.Tag = Address
+                Dim Item As ListViewItem = ListView1.Items.Add(FileNameText)
+                Item.Tag = Address
                 If Not URL Is Nothing Then
-                    Node.ImageIndex = ListView1.SmallImageList.Images.Count - 1
+                    Item.ImageIndex = ListView1.SmallImageList.Images.Count - 1
                 Else
-                    Node.ImageIndex = 0
+                    Item.ImageIndex = 0
                 End If
                 FavInfo = Nothing
                 Count += 1
@@ -606,17 +606,17 @@ Partial Friend Class MainForm
         Try
             Dim prp As System.IO.Stream = prs.GetResponseStream
             Dim brp As New System.IO.BinaryReader(prp)
-            Dim myLong As Long = prs.ContentLength
-            Dim byteStream() As Byte
-            If myLong >= 0 Then
-                byteStream = brp.ReadBytes(CInt(myLong))
+            Dim contentLength As Long = prs.ContentLength
+            Dim bytes() As Byte
+            If contentLength >= 0 Then
+                bytes = brp.ReadBytes(CInt(contentLength))
             Else
                 ' no Content-Length (a chunked reply): read to the end
                 Dim rest As New System.IO.MemoryStream()
                 prp.CopyTo(rest)
-                byteStream = rest.ToArray()
+                bytes = rest.ToArray()
             End If
-            DownloadBytes = byteStream
+            DownloadBytes = bytes
         Finally
             prs.Close()
         End Try
@@ -624,7 +624,7 @@ Partial Friend Class MainForm
 #End Region
 
 #Region "Treeview_BeforeExpand"
-    Private Sub HandleFolderSelecting(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewCancelEventArgs) Handles Treeview1.BeforeExpand
+    Private Sub HandleFolderExpanding(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewCancelEventArgs) Handles Treeview1.BeforeExpand
 
     End Sub
 #End Region
@@ -636,11 +636,11 @@ Partial Friend Class MainForm
 
         Try
             ' Calculate the location where the drop occured
-            Dim targetPostion As Point = New Point(e.X, e.Y)
+            Dim targetPosition As Point = New Point(e.X, e.Y)
             ' Map the drop location to a client coordinate
-            targetPostion = Treeview1.PointToClient(targetPostion)
+            targetPosition = Treeview1.PointToClient(targetPosition)
             ' Retrieve the node where the drop occured
-            cn = Treeview1.GetNodeAt(targetPostion)
+            cn = Treeview1.GetNodeAt(targetPosition)
 
             If Not cn Is Nothing Then
 

@@ -45,7 +45,7 @@ Partial Friend Class MainForm
 	Friend WithEvents EditMoveToFolderMenu As TD.SandBar.MenuButtonItem
 	Friend WithEvents EditSelectAllMenu As TD.SandBar.MenuButtonItem
 	Friend WithEvents GoButton As TD.SandBar.ButtonItem
-	Friend WithEvents EdiInvertSelectionMenu As TD.SandBar.MenuButtonItem
+	Friend WithEvents EditInvertSelectionMenu As TD.SandBar.MenuButtonItem
 	''' <summary>
 	''' The address bar is a combo box item, so it holds typed text alongside its list of entries.
 	''' </summary>

@@ -57,7 +57,7 @@ Partial Friend Class MainForm
         End If
     End Sub
 
-    Private Sub ListItemDrag(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemDragEventArgs) Handles Treeview1.ItemDrag
+    Private Sub TreeItemDrag(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemDragEventArgs) Handles Treeview1.ItemDrag
         DoDragDrop(e.Item, DragDropEffects.Move)
     End Sub
 
@@ -65,7 +65,7 @@ Partial Friend Class MainForm
 
     End Sub
 
-    Private Sub ReloadTree(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListView1.ItemActivate, FavoriteOpen.Activate
+    Private Sub ActivateFavorite(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListView1.ItemActivate, FavoriteOpen.Activate
         OpenFavorite()
     End Sub
 
@@ -85,7 +85,7 @@ Partial Friend Class MainForm
         End If
     End Sub
 
-    Private Sub TreeItemDrag(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemDragEventArgs) Handles ListView1.ItemDrag
+    Private Sub ListItemDrag(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemDragEventArgs) Handles ListView1.ItemDrag
         DoDragDrop(e.Item, DragDropEffects.Move)
     End Sub
 
@@ -141,8 +141,8 @@ Partial Friend Class MainForm
     End Sub
 
     Private Sub OnDocumentComplete(ByVal sender As Object, ByVal e As AxSHDocVw.DWebBrowserEvents2_DocumentCompleteEvent) Handles AxWebBrowser1.DocumentComplete
-        _busyState.SetEnabled(AxWebBrowser1.Busy)
-        _refreshState.SetEnabled(Not AxWebBrowser1.Busy)
+        _stopShortcut.SetEnabled(AxWebBrowser1.Busy)
+        _searchShortcut.SetEnabled(Not AxWebBrowser1.Busy)
         _addFavoriteShortcut.SetEnabled(Not AxWebBrowser1.Busy)
     End Sub
 
@@ -151,14 +151,14 @@ Partial Friend Class MainForm
             Case 2
                 _backShortcut.SetEnabled(e.enable)
             Case 1
-                _backEnabledState.SetEnabled(e.enable)
+                _forwardShortcut.SetEnabled(e.enable)
             Case -1
                 Dim printEnabled As Boolean
                 Dim refreshEnabled As Boolean = AxWebBrowser1.QueryStatusWB(SHDocVw.OLECMDID.OLECMDID_REFRESH) = (SHDocVw.OLECMDF.OLECMDF_SUPPORTED Or SHDocVw.OLECMDF.OLECMDF_ENABLED)
                 printEnabled = AxWebBrowser1.QueryStatusWB(SHDocVw.OLECMDID.OLECMDID_PRINT) = (SHDocVw.OLECMDF.OLECMDF_SUPPORTED Or SHDocVw.OLECMDF.OLECMDF_ENABLED)
-                _backState.SetEnabled(refreshEnabled)
-                _busyState.SetEnabled(AxWebBrowser1.Busy)
-                _refreshState.SetEnabled(Not AxWebBrowser1.Busy)
+                _refreshShortcut.SetEnabled(refreshEnabled)
+                _stopShortcut.SetEnabled(AxWebBrowser1.Busy)
+                _searchShortcut.SetEnabled(Not AxWebBrowser1.Busy)
                 _addFavoriteShortcut.SetEnabled(Not AxWebBrowser1.Busy)
         End Select
     End Sub
