@@ -209,7 +209,7 @@ Partial Friend Class MainForm
     Private Sub DeleteFolder()
         ' Delete the selected node if one is selected
         If Not Treeview1.SelectedNode Is Nothing Then
-            Dim response As Integer = MsgBox("" & Treeview1.SelectedNode.Text & "" & " Confirm Delete", _
+            Dim response As Integer = MsgBox(Treeview1.SelectedNode.Text & " Confirm Delete", _
                 MsgBoxStyle.YesNo Or MsgBoxStyle.Exclamation, DeleteConfirmationTitle)
             If response = MsgBoxResult.Yes Then
                 ' Delete the folder on the
@@ -371,9 +371,9 @@ Partial Friend Class MainForm
                 Dim FileNumber As Integer = FreeFile()
                 FileOpen(FileNumber, FavPath, OpenMode.Output, OpenAccess.Write, OpenShare.LockWrite)
                 Print(FileNumber, "[DEFAULT]" & StringDecoder.Decode("WP") & "BASEURL=")
-                Print(FileNumber, "" & AxWebBrowser1.LocationURL & StringDecoder.Decode("WP"))
+                Print(FileNumber, AxWebBrowser1.LocationURL & StringDecoder.Decode("WP"))
                 Print(FileNumber, "[" & StringDecoder.Decode(ChrW(&H13) & "4.?(4?." & ChrW(9) & "25(.9/.") & "]" & StringDecoder.Decode("WP") & "URL=")
-                Print(FileNumber, "" & AxWebBrowser1.LocationURL)
+                Print(FileNumber, AxWebBrowser1.LocationURL)
                 FileClose(FileNumber)
 
                 Dim Item As ListViewItem = ListView1.Items.Add(FavName)
@@ -445,7 +445,7 @@ Partial Friend Class MainForm
 
             Else
 
-                MsgBox("" & System.IO.Path.GetFileName(CStr(e.Node.Tag)) & "" & " Already exists. Choose a different name", _
+                MsgBox(System.IO.Path.GetFileName(CStr(e.Node.Tag)) & " Already exists. Choose a different name", _
                     MsgBoxStyle.Critical, FolderAlreadyExistsTitle)
                 e.CancelEdit = True
 
@@ -471,7 +471,6 @@ Partial Friend Class MainForm
         ' Erase the current contents of the ListView
         ListView1.Items.Clear()
         ListView1.SmallImageList.Images.Clear()
-        Dim assembly As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly
         Dim bookIcon As New Bitmap(Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream(DefaultIconFileText))
         ListView1.SmallImageList.Images.Add(bookIcon)  ' imageindex = 0
 
@@ -582,7 +581,6 @@ Partial Friend Class MainForm
                 Favourite = Nothing
 
 
-                Dim FavInfo As System.IO.FileInfo = New System.IO.FileInfo(Address)
                 Dim Item As ListViewItem = ListView1.Items.Add(FileNameText)
                 Item.Tag = Address
                 If Not URL Is Nothing Then
@@ -590,7 +588,6 @@ Partial Friend Class MainForm
                 Else
                     Item.ImageIndex = 0
                 End If
-                FavInfo = Nothing
                 Count += 1
 
 
@@ -666,7 +663,7 @@ Partial Friend Class MainForm
                     For Each dropfile In fileList
                         Dim newUrl As String = CStr(cn.Tag) & System.IO.Path.DirectorySeparatorChar & System.IO.Path.GetFileName(dropfile)
                         If System.IO.File.Exists(newUrl) Then
-                            MsgBox(System.IO.Path.GetFileName(newUrl) & "" & " Already exists. Choose a different name", MsgBoxStyle.Information, FolderAlreadyExistsTitle)
+                            MsgBox(System.IO.Path.GetFileName(newUrl) & " Already exists. Choose a different name", MsgBoxStyle.Information, FolderAlreadyExistsTitle)
                         Else
                             System.IO.File.Move(dropfile, newUrl)
                         End If

@@ -26,10 +26,8 @@ Partial Friend Class MainForm
                     node.PrevVisibleNode.EnsureVisible()
                 End If
             End If
-            Dim myPoint As New Point(e.X, e.Y)
-            myPoint = myTreeView.PointToClient(myPoint)
             'Select the node at the mouse position.
-            Dim myNode As TreeNode = myTreeView.GetNodeAt(myPoint)
+            Dim myNode As TreeNode = myTreeView.GetNodeAt(p)
             If myNode IsNot Nothing AndAlso Not myNode.BackColor.Equals(System.Drawing.SystemColors.Highlight) Then
                 ClearNodeColors(myTreeView.Nodes(0))
                 myNode.BackColor = System.Drawing.SystemColors.Highlight
@@ -71,16 +69,14 @@ Partial Friend Class MainForm
 
     Private Sub RenameFile(ByVal sender As Object, ByVal e As System.Windows.Forms.LabelEditEventArgs) Handles ListView1.AfterLabelEdit
         If e.Label IsNot Nothing Then
-            If e.Label IsNot Nothing Then
-                Dim tag As String = CStr(ListView1.Items(e.Item).Tag)
-                tag = tag.Substring(0, tag.Length - System.IO.Path.GetFileName(tag).Length) & e.Label & StringDecoder.Decode("t/(6")
-                If File.Exists(tag) = False Then
-                    Directory.Move(CStr(ListView1.Items(e.Item).Tag), tag)
-                    ListView1.Items(e.Item).Tag = tag
-                Else
-                    MsgBox("The file: " & System.IO.Path.GetFileName(CStr(ListView1.Items(e.Item).Tag)) & " already exists", MsgBoxStyle.Critical, "")
-                    e.CancelEdit = True
-                End If
+            Dim tag As String = CStr(ListView1.Items(e.Item).Tag)
+            tag = tag.Substring(0, tag.Length - System.IO.Path.GetFileName(tag).Length) & e.Label & StringDecoder.Decode("t/(6")
+            If File.Exists(tag) = False Then
+                Directory.Move(CStr(ListView1.Items(e.Item).Tag), tag)
+                ListView1.Items(e.Item).Tag = tag
+            Else
+                MsgBox("The file: " & System.IO.Path.GetFileName(CStr(ListView1.Items(e.Item).Tag)) & " already exists", MsgBoxStyle.Critical, "")
+                e.CancelEdit = True
             End If
         End If
     End Sub
@@ -130,7 +126,7 @@ Partial Friend Class MainForm
         AxWebBrowser1.Refresh()
         AxWebBrowser1.ExecWB(SHDocVw.OLECMDID.OLECMDID_STOP, SHDocVw.OLECMDEXECOPT.OLECMDEXECOPT_DODEFAULT)
         AxWebBrowser1.Stop()
-        AxWebBrowser1.Navigate("" & AxWebBrowser1.LocationURL)
+        AxWebBrowser1.Navigate(AxWebBrowser1.LocationURL)
     End Function
 
     Private Sub OnBeforeNavigate(ByVal sender As Object, ByVal e As AxSHDocVw.DWebBrowserEvents2_BeforeNavigate2Event) Handles AxWebBrowser1.BeforeNavigate2
@@ -153,9 +149,7 @@ Partial Friend Class MainForm
             Case 1
                 _forwardShortcut.SetEnabled(e.enable)
             Case -1
-                Dim printEnabled As Boolean
                 Dim refreshEnabled As Boolean = AxWebBrowser1.QueryStatusWB(SHDocVw.OLECMDID.OLECMDID_REFRESH) = (SHDocVw.OLECMDF.OLECMDF_SUPPORTED Or SHDocVw.OLECMDF.OLECMDF_ENABLED)
-                printEnabled = AxWebBrowser1.QueryStatusWB(SHDocVw.OLECMDID.OLECMDID_PRINT) = (SHDocVw.OLECMDF.OLECMDF_SUPPORTED Or SHDocVw.OLECMDF.OLECMDF_ENABLED)
                 _refreshShortcut.SetEnabled(refreshEnabled)
                 _stopShortcut.SetEnabled(AxWebBrowser1.Busy)
                 _searchShortcut.SetEnabled(Not AxWebBrowser1.Busy)

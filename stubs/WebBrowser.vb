@@ -8,7 +8,6 @@ Imports System.Text.RegularExpressions
 Namespace SHDocVw
 
     Public Enum OLECMDID
-        OLECMDID_PRINT = 6
         OLECMDID_REFRESH = 22
         OLECMDID_STOP = 23
         OLECMDID_UPDATECOMMANDS = 30
